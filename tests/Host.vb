@@ -3,6 +3,12 @@
 ''' its centre, then rendered through its own paint with DrawToBitmap.
 ''' </summary>
 Module Host
+    ''' <summary>
+    ''' The colour of SolidImage, and that colour darkened to 90% as the hover look draws it.
+    ''' </summary>
+    Friend ReadOnly theImageColor As Color = Color.FromArgb(200, 100, 50)
+    Friend ReadOnly theHardColor As Color = Color.FromArgb(180, 90, 45)
+
     Function Render(theControl As Control, Optional theHover As Boolean = False) As Bitmap
         Using theForm As New Form With {.StartPosition = FormStartPosition.Manual, .Location = New Point(100, 100), .ClientSize = New Size(300, 200)}
             theForm.Controls.Add(theControl)
@@ -27,12 +33,12 @@ Module Host
     End Sub
 
     ''' <summary>
-    ''' A 16 x 16 image in one colour, (200, 100, 50), which the hover look darkens to (180, 90, 45).
+    ''' A 16 x 16 image in theImageColor.
     ''' </summary>
     Function SolidImage() As Bitmap
         Dim theImage As New Bitmap(16, 16)
         Using theGraphics As Graphics = Graphics.FromImage(theImage)
-            theGraphics.Clear(Color.FromArgb(200, 100, 50))
+            theGraphics.Clear(theImageColor)
         End Using
         Return theImage
     End Function

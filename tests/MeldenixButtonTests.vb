@@ -1,7 +1,4 @@
 Public Class MeldenixButtonTests
-    Private Shared ReadOnly theImageColor As Color = Color.FromArgb(200, 100, 50)
-    Private Shared ReadOnly theHardColor As Color = Color.FromArgb(180, 90, 45)
-
     <Fact>
     Public Sub BlackLookPaintsDarkGradientsHoverAndDisabledGreys()
         Dim theButton As New MeldenixButton With {.ForeColor = Color.Red}

@@ -33,9 +33,9 @@ Public Class MeldenixButtonTopTests
     <Fact>
     Public Sub ImageIsDrawnEightPixelsInAndDarkenedOnHover()
         Dim theAway As Bitmap = Render(New MeldenixButtonTop With {.Image = SolidImage()})
-        AssertColor(Color.FromArgb(200, 100, 50), theAway.GetPixel(8, 8))
-        Assert.NotEqual(Color.FromArgb(200, 100, 50).ToArgb(), theAway.GetPixel(7, 8).ToArgb())
-        AssertColor(Color.FromArgb(180, 90, 45), Render(New MeldenixButtonTop With {.Image = SolidImage()}, True).GetPixel(10, 10), 1)
+        AssertColor(theImageColor, theAway.GetPixel(8, 8))
+        Assert.NotEqual(theImageColor.ToArgb(), theAway.GetPixel(7, 8).ToArgb())
+        AssertColor(theHardColor, Render(New MeldenixButtonTop With {.Image = SolidImage()}, True).GetPixel(10, 10), 1)
     End Sub
 
     Private Shared Function CountOrangeRed(theBitmap As Bitmap) As Integer
