@@ -173,10 +173,12 @@ Public Class MeldenixButton
 
     Protected Overrides Sub OnMouseEnter(e As EventArgs)
         Me.Invalidate()
+        MyBase.OnMouseEnter(e)
     End Sub
 
     Protected Overrides Sub OnMouseLeave(e As EventArgs)
         Me.Invalidate()
+        MyBase.OnMouseLeave(e)
     End Sub
 
     ''' <summary>
@@ -185,9 +187,11 @@ Public Class MeldenixButton
     ''' </summary>
     Protected Overrides Sub OnMouseMove(mevent As MouseEventArgs)
         Me.Invalidate()
+        MyBase.OnMouseMove(mevent)
     End Sub
     Protected Overrides Sub OnLostFocus(e As EventArgs)
         Me.Invalidate()
+        MyBase.OnLostFocus(e)
     End Sub
     ''' <summary>
     ''' Each style value maps to exactly one paint routine.
@@ -355,12 +359,16 @@ Public Class MeldenixButton
                 If theOnMouse = True Or theDown = True Then
                     ' Hover or press draws a copy with colours darkened to 90%; disabled draws a
                     ' copy at 30% alpha.
-                    e.Graphics.DrawImage(fnSetImageHard(Me.Image), theX, theY, Me.Image.Width, Me.Image.Height)
+                    Using theImage As Image = fnSetImageHard(Me.Image)
+                        e.Graphics.DrawImage(theImage, theX, theY, Me.Image.Width, Me.Image.Height)
+                    End Using
                 Else
                     e.Graphics.DrawImage(Me.Image, theX, theY, Me.Image.Width, Me.Image.Height)
                 End If
             Else
-                e.Graphics.DrawImage(fnSetImageOpacity(Me.Image, 0.3), theX, theY, Me.Image.Width, Me.Image.Height)
+                Using theImage As Image = fnSetImageOpacity(Me.Image, 0.3)
+                    e.Graphics.DrawImage(theImage, theX, theY, Me.Image.Width, Me.Image.Height)
+                End Using
             End If
         End If
 
@@ -382,7 +390,9 @@ Public Class MeldenixButton
             e.Graphics.DrawString(Arr_Temp(0), Me.Font, theSolidBrush2, theRectangle.Width / 2 + GapX, Math.Round(theRectangle.Height / 2) + GapY + 1 + IIf(theDown = True, 1, 0), theStringFormat)
             ' The sub lines use 60% of the font size with only its name kept, e.g. 9pt becomes
             ' 5.4pt regular.
-            e.Graphics.DrawString(theContents, New Font(Me.Font.Name, Me.Font.Size * 0.6), theSolidBrush2, theRectangle.Width / 2 + GapX, Math.Round(theRectangle.Height / 2) + GapY + 1 + IIf(theDown = True, 1, 0), theStringFormat)
+            Using theSubFont As New Font(Me.Font.Name, Me.Font.Size * 0.6)
+                e.Graphics.DrawString(theContents, theSubFont, theSolidBrush2, theRectangle.Width / 2 + GapX, Math.Round(theRectangle.Height / 2) + GapY + 1 + IIf(theDown = True, 1, 0), theStringFormat)
+            End Using
 
         Else
 
@@ -533,13 +543,17 @@ Public Class MeldenixButton
             theY = Me.Size.Height / 2 - Me.Image.Size.Height / 2 + GapImageY + IIf(theDown = True, 1, 0)
             If Me.Enabled = True Then
                 If theOnMouse = True Or theDown = True Then
-                    e.Graphics.DrawImage(fnSetImageHard(Me.Image), theX, theY, Me.Image.Width, Me.Image.Height)
+                    Using theImage As Image = fnSetImageHard(Me.Image)
+                        e.Graphics.DrawImage(theImage, theX, theY, Me.Image.Width, Me.Image.Height)
+                    End Using
                 Else
                     e.Graphics.DrawImage(Me.Image, theX, theY, Me.Image.Width, Me.Image.Height)
 
                 End If
             Else
-                e.Graphics.DrawImage(fnSetImageOpacity(Me.Image, 0.3), theX, theY, Me.Image.Width, Me.Image.Height)
+                Using theImage As Image = fnSetImageOpacity(Me.Image, 0.3)
+                    e.Graphics.DrawImage(theImage, theX, theY, Me.Image.Width, Me.Image.Height)
+                End Using
 
             End If
             ' GapImageX is added to the image x and again to the text x, and GapX is not used.
@@ -567,6 +581,10 @@ Public Class MeldenixButton
         theSolidBrush1.Dispose()
         theStringFormat.Dispose()
         theSolidBrush2.Dispose()
+        theLinePen_2.Dispose()
+        theLinePen_3.Dispose()
+        theStringFormat2.Dispose()
+        theSolidBrush3.Dispose()
     End Sub
     ''' <summary>
     ''' Like the White look, but a single solid fill shows state, and corner rounding can be turned
@@ -682,13 +700,17 @@ Public Class MeldenixButton
             Dim theY As Integer = Me.Size.Height / 2 - Me.Image.Size.Height / 2 + GapImageY + IIf(theDown = True, 1, 0)
             If Me.Enabled = True Then
                 If theOnMouse = True Or theDown = True Then
-                    e.Graphics.DrawImage(fnSetImageHard(Me.Image), theX, theY, Me.Image.Width, Me.Image.Height)
+                    Using theImage As Image = fnSetImageHard(Me.Image)
+                        e.Graphics.DrawImage(theImage, theX, theY, Me.Image.Width, Me.Image.Height)
+                    End Using
                 Else
                     e.Graphics.DrawImage(Me.Image, theX, theY, Me.Image.Width, Me.Image.Height)
 
                 End If
             Else
-                e.Graphics.DrawImage(fnSetImageOpacity(Me.Image, 0.3), theX, theY, Me.Image.Width, Me.Image.Height)
+                Using theImage As Image = fnSetImageOpacity(Me.Image, 0.3)
+                    e.Graphics.DrawImage(theImage, theX, theY, Me.Image.Width, Me.Image.Height)
+                End Using
             End If
 
             e.Graphics.DrawString(Me.Text, Me.Font, theSolidBrush2, theX + Me.Image.Size.Width + 4 + GapImageX, Math.Round(theButtonDrawRectangle.Height / 2) + GapY + 1 + toDown, theStringFormat2)
@@ -715,6 +737,10 @@ Public Class MeldenixButton
         theLinePen.Dispose()
         theStringFormat.Dispose()
         theSolidBrush2.Dispose()
+        theLinePen_2.Dispose()
+        theLinePen_CenterLine.Dispose()
+        theStringFormat2.Dispose()
+        theSolidBrush3.Dispose()
 
 #End Region
 
@@ -777,13 +803,17 @@ Public Class MeldenixButton
             Dim theY As Integer = Me.Size.Height / 2 - Me.Image.Size.Height / 2 + GapImageY + IIf(theDown = True, 1, 0)
             If Me.Enabled = True Then
                 If theOnMouse = True Or theDown = True Then
-                    e.Graphics.DrawImage(fnSetImageHard(Me.Image), theX, theY, Me.Image.Width, Me.Image.Height)
+                    Using theImage As Image = fnSetImageHard(Me.Image)
+                        e.Graphics.DrawImage(theImage, theX, theY, Me.Image.Width, Me.Image.Height)
+                    End Using
                 Else
                     e.Graphics.DrawImage(Me.Image, theX, theY, Me.Image.Width, Me.Image.Height)
 
                 End If
             Else
-                e.Graphics.DrawImage(fnSetImageOpacity(Me.Image, 0.3), theX, theY, Me.Image.Width, Me.Image.Height)
+                Using theImage As Image = fnSetImageOpacity(Me.Image, 0.3)
+                    e.Graphics.DrawImage(theImage, theX, theY, Me.Image.Width, Me.Image.Height)
+                End Using
 
             End If
         End If
@@ -802,7 +832,9 @@ Public Class MeldenixButton
             Next
             e.Graphics.DrawString(Arr_Temp(0), Me.Font, theSolidBrush2, theButtonDrawRectangle.Width / 2 + GapX, Math.Round(theButtonDrawRectangle.Height / 2) + GapY + 1 + IIf(theDown = True, 1, 0), theStringFormat)
             ' Flat sub text is 80% of the font size, e.g. 10pt becomes 8pt regular.
-            e.Graphics.DrawString(theContents, New Font(Me.Font.Name, Me.Font.Size * 0.8), theSolidBrush2, theButtonDrawRectangle.Width / 2 + GapX, Math.Round(theButtonDrawRectangle.Height / 2) + GapY + 1 + IIf(theDown = True, 1, 0), theStringFormat)
+            Using theSubFont As New Font(Me.Font.Name, Me.Font.Size * 0.8)
+                e.Graphics.DrawString(theContents, theSubFont, theSolidBrush2, theButtonDrawRectangle.Width / 2 + GapX, Math.Round(theButtonDrawRectangle.Height / 2) + GapY + 1 + IIf(theDown = True, 1, 0), theStringFormat)
+            End Using
 
         Else
 
@@ -814,6 +846,7 @@ Public Class MeldenixButton
         theLinePen.Dispose()
         theStringFormat.Dispose()
         theSolidBrush2.Dispose()
+        theLinePen_2.Dispose()
     End Sub
     ''' <summary>
     ''' Toggle look coloured by OnOff; hover is shown only while off.
@@ -875,7 +908,9 @@ Public Class MeldenixButton
                 e.Graphics.DrawImage(Me.Image, theX, theY, Me.Image.Width, Me.Image.Height)
 
             Else
-                e.Graphics.DrawImage(fnSetImageOpacity(Me.Image, 0.3), theX, theY, Me.Image.Width, Me.Image.Height)
+                Using theImage As Image = fnSetImageOpacity(Me.Image, 0.3)
+                    e.Graphics.DrawImage(theImage, theX, theY, Me.Image.Width, Me.Image.Height)
+                End Using
 
             End If
         End If
@@ -962,13 +997,17 @@ Public Class MeldenixButton
             theY = Me.Size.Height / 2 - Me.Image.Size.Height / 2 + GapImageY + IIf(theDown = True, 1, 0)
             If Me.Enabled = True Then
                 If theOnMouse = True Or theDown = True Then
-                    e.Graphics.DrawImage(fnSetImageHard(Me.Image), theX, theY, Me.Image.Width, Me.Image.Height)
+                    Using theImage As Image = fnSetImageHard(Me.Image)
+                        e.Graphics.DrawImage(theImage, theX, theY, Me.Image.Width, Me.Image.Height)
+                    End Using
                 Else
                     e.Graphics.DrawImage(Me.Image, theX, theY, Me.Image.Width, Me.Image.Height)
 
                 End If
             Else
-                e.Graphics.DrawImage(fnSetImageOpacity(Me.Image, 0.3), theX, theY, Me.Image.Width, Me.Image.Height)
+                Using theImage As Image = fnSetImageOpacity(Me.Image, 0.3)
+                    e.Graphics.DrawImage(theImage, theX, theY, Me.Image.Width, Me.Image.Height)
+                End Using
 
             End If
         End If
@@ -979,6 +1018,8 @@ Public Class MeldenixButton
         theLinePen.Dispose()
         theStringFormat.Dispose()
         theSolidBrush2.Dispose()
+        theLinePen_2.Dispose()
+        theFont.Dispose()
     End Sub
 #End Region
 
@@ -996,6 +1037,8 @@ Public Class MeldenixButton
             Dim imgAttribute As New System.Drawing.Imaging.ImageAttributes
             imgAttribute.SetColorMatrix(colormatrix, System.Drawing.Imaging.ColorMatrixFlag.[Default], System.Drawing.Imaging.ColorAdjustType.Bitmap)
             graphics.DrawImage(img, New Rectangle(0, 0, bmp.Width, bmp.Height), 0, 0, img.Width, img.Height, GraphicsUnit.Pixel, imgAttribute)
+            imgAttribute.Dispose()
+            graphics.Dispose()
         Catch
         End Try
 
@@ -1016,6 +1059,8 @@ Public Class MeldenixButton
             imgAttribute.SetColorMatrix(colormatrix, System.Drawing.Imaging.ColorMatrixFlag.[Default], System.Drawing.Imaging.ColorAdjustType.Bitmap)
 
             graphics.DrawImage(img, New Rectangle(0, 0, bmp.Width, bmp.Height), 0, 0, img.Width, img.Height, GraphicsUnit.Pixel, imgAttribute)
+            imgAttribute.Dispose()
+            graphics.Dispose()
         Catch
         End Try
         Return bmp

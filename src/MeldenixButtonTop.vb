@@ -94,6 +94,8 @@ Public Partial Class MeldenixButtonTop
             iaAttributes = New ImageAttributes
             iaAttributes.SetColorMatrix(cmxSoft, ColorMatrixFlag.Default, ColorAdjustType.Bitmap)
             graph.DrawImage(img, New Rectangle(0, 0, bmNewImage.Width, bmNewImage.Height), 0, 0, img.Width, img.Height, GraphicsUnit.Pixel, iaAttributes)
+            iaAttributes.Dispose()
+            graph.Dispose()
         Catch ex As Exception
         End Try
         Return bmNewImage
@@ -114,6 +116,8 @@ Public Partial Class MeldenixButtonTop
             iaAttributes = New ImageAttributes
             iaAttributes.SetColorMatrix(cmxSoft, ColorMatrixFlag.Default, ColorAdjustType.Bitmap)
             graph.DrawImage(img, New Rectangle(0, 0, bmNewImage.Width, bmNewImage.Height), 0, 0, img.Width, img.Height, GraphicsUnit.Pixel, iaAttributes)
+            iaAttributes.Dispose()
+            graph.Dispose()
         Catch ex As Exception
         End Try
         Return bmNewImage
@@ -288,6 +292,7 @@ Public Partial Class MeldenixButtonTop
                 pnFocus.DashStyle = DashStyle.Dot
                 pnFocus.DashCap = DashCap.Round
                 e.Graphics.DrawRectangle(pnFocus, rctBlurBackground.X + 1, rctBlurBackground.Y + 1, rctBlurBackground.Width - 3, rctBlurBackground.Height - 3)
+                pnFocus.Dispose()
             End If
 
             If Me.Image Is Nothing Then
@@ -307,10 +312,14 @@ Public Partial Class MeldenixButtonTop
                 If Not Me.Enabled Then
                     ' Disabled icons are drawn at 30% opacity. Hover and press use the 90%
                     ' darkened copy.
-                    e.Graphics.DrawImage(fnSetImageOpacity(Me.Image, 0.3), x, y, Me.Image.Width, Me.Image.Height)
+                    Using imgFaded As Image = fnSetImageOpacity(Me.Image, 0.3)
+                        e.Graphics.DrawImage(imgFaded, x, y, Me.Image.Width, Me.Image.Height)
+                    End Using
                 Else
                     If blnHot Or blnPress Then
-                        e.Graphics.DrawImage(fnSetImageHard(Me.Image), x, y, Me.Image.Width, Me.Image.Height)
+                        Using imgHard As Image = fnSetImageHard(Me.Image)
+                            e.Graphics.DrawImage(imgHard, x, y, Me.Image.Width, Me.Image.Height)
+                        End Using
                     Else
                         e.Graphics.DrawImage(Me.Image, x, y, Me.Image.Width, Me.Image.Height)
                     End If
@@ -339,9 +348,13 @@ Public Partial Class MeldenixButtonTop
         Finally
             sbrWhite.Dispose()
             penOut1.Dispose()
-            lrbNormalGradientBG.Dispose()
+            penOut2.Dispose()
+            penBlur1.Dispose()
+            If lrbNormalGradientBG IsNot Nothing Then lrbNormalGradientBG.Dispose()
             strSF.Dispose()
+            strSFTextImage.Dispose()
             sbfButtonsDot.Dispose()
+            sbrDot.Dispose()
         End Try
     End Sub
 End Class

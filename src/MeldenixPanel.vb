@@ -35,7 +35,7 @@ Public Class MeldenixPanel
         End Get
         Set(ByVal Value As Color)
             colOutLine = Value
-
+            Invalidate()
         End Set
     End Property
 

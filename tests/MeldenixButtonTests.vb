@@ -8,7 +8,12 @@ Public Class MeldenixButtonTests
         AssertColor(Color.Black, theAway.GetPixel(44, 0))
         Assert.Equal(Color.White.ToArgb(), theButton.ForeColor.ToArgb())
 
-        Dim theHover As Bitmap = Render(New MeldenixButton, True)
+        ' A host's handler hears the pointer move over the button.
+        Dim theMoves As Integer = 0
+        Dim theHoverButton As New MeldenixButton
+        AddHandler theHoverButton.MouseMove, Sub() theMoves += 1
+        Dim theHover As Bitmap = Render(theHoverButton, True)
+        Assert.True(theMoves > 0)
         AssertColor(Color.FromArgb(43, 43, 43), theHover.GetPixel(44, 3), 2)
         AssertColor(Color.FromArgb(12, 12, 12), theHover.GetPixel(44, 17), 2)
 

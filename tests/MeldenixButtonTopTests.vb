@@ -28,6 +28,10 @@ Public Class MeldenixButtonTopTests
         Dim theBitmap As Bitmap = Render(theButton)
         AssertColor(theButton.BackColor, theBitmap.GetPixel(60, 16))
         AssertColor(Color.FromArgb(102, 102, 102), theBitmap.GetPixel(51, 16))
+        ' Padding that leaves the face two pixels wide gives no room for its gradient; the
+        ' button still paints.
+        Dim theNarrow As New MeldenixButtonTop With {.fnRightPadding = 70}
+        AssertColor(theNarrow.BackColor, Render(theNarrow).GetPixel(60, 16))
     End Sub
 
     <Fact>
