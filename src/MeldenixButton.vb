@@ -377,17 +377,17 @@ Public Class MeldenixButton
 
         If SubTextMode = True And theContents.Split(vbCrLf).Length > 1 Then
             '부제 사용모드 확인 
-            Dim Arr_Temp As String() = theContents.Split(vbCrLf)
+            Dim theLines As String() = theContents.Split(vbCrLf)
             ' The main line gets one trailing break per sub piece, and the sub block starts with a
             ' break. Both blocks are centred on the same point, so the padding pushes the main
             ' line up and the sub lines down. With two pieces, the main block is "Title" plus a
             ' break and the sub block is a break, "Sub" and a break.
-            Arr_Temp(0) = Arr_Temp(0) + StrDup(Arr_Temp.Length - 1, vbCrLf)
+            theLines(0) = theLines(0) + StrDup(theLines.Length - 1, vbCrLf)
             theContents = vbCrLf
-            For i As Integer = 1 To Arr_Temp.Length - 1
-                theContents = theContents + Arr_Temp(i) + vbCrLf
+            For i As Integer = 1 To theLines.Length - 1
+                theContents = theContents + theLines(i) + vbCrLf
             Next
-            e.Graphics.DrawString(Arr_Temp(0), Me.Font, theSolidBrush2, theRectangle.Width / 2 + GapX, Math.Round(theRectangle.Height / 2) + GapY + 1 + IIf(theDown = True, 1, 0), theStringFormat)
+            e.Graphics.DrawString(theLines(0), Me.Font, theSolidBrush2, theRectangle.Width / 2 + GapX, Math.Round(theRectangle.Height / 2) + GapY + 1 + IIf(theDown = True, 1, 0), theStringFormat)
             ' The sub lines use 60% of the font size with only its name kept, e.g. 9pt becomes
             ' 5.4pt regular.
             Using theSubFont As New Font(Me.Font.Name, Me.Font.Size * 0.6)
@@ -417,12 +417,12 @@ Public Class MeldenixButton
         Dim theRectangle As Rectangle = theButtonDrawRectangle
         Dim theFirstPoint(3) As Point
         Dim theSecondPoint(5) As Point
-        Dim theCenterRectangle As Rectangle = theButtonDrawRectangle
-        Dim theCenterRectangle2 As Rectangle = theButtonDrawRectangle
+        Dim theBandRectangle As Rectangle = theButtonDrawRectangle
+        Dim theFocusRectangle As Rectangle = theButtonDrawRectangle
         Dim theSolidBrush As New SolidBrush(Color.White)
         Dim theLinePen As New Pen(Color.FromArgb(&HD6, &HDB, &HE5))
         Dim theLinePen_2 As New Pen(Color.FromArgb(&HC5, &HCA, &HD4))
-        Dim theLinePen_3 As New Pen(Color.FromArgb(&H88, &H91, &HA9))
+        Dim theFocusPen As New Pen(Color.FromArgb(&H88, &H91, &HA9))
         Dim theOnMouse As Boolean = False
         Dim theDown As Boolean = False
         Dim theStringFormat As New StringFormat
@@ -447,16 +447,16 @@ Public Class MeldenixButton
         ' 
         ' 하단 오버용 사이즈 
         ' 
-        theCenterRectangle.X += 1
+        theBandRectangle.X += 1
         ' The lower gradient band starts just above the middle. For Height 24 the inner height is
         ' 23, Round(11.5) = 12, so Y = 11 and the band is 12 rows, raised to 13 below.
-        theCenterRectangle.Y += Math.Round(theRectangle.Height / 2) - 1
-        theCenterRectangle.Width -= 2
-        theCenterRectangle.Height = Math.Round(theRectangle.Height / 2)
+        theBandRectangle.Y += Math.Round(theRectangle.Height / 2) - 1
+        theBandRectangle.Width -= 2
+        theBandRectangle.Height = Math.Round(theRectangle.Height / 2)
         ' The band height is kept odd.
-        If theCenterRectangle.Height Mod 2 = 0 Then theCenterRectangle.Height += 1
+        If theBandRectangle.Height Mod 2 = 0 Then theBandRectangle.Height += 1
 
-        Dim theSolidBrush1 As Drawing2D.LinearGradientBrush
+        Dim theGradientBrush As Drawing2D.LinearGradientBrush
 
         If Me.Enabled = True Then
             '마우스 가 버튼 위에 있을때 
@@ -470,11 +470,11 @@ Public Class MeldenixButton
 
                     ' Pressed moves the gradient band to cover from the top down to 8 rows short
                     ' of the inner height; for Height 24 that is 23 - 8 = 15 rows.
-                    theCenterRectangle.X = theRectangle.X + 1
-                    theCenterRectangle.Y = theRectangle.Y + 1
-                    theCenterRectangle.Width = theRectangle.Width - 1
-                    theCenterRectangle.Height = theRectangle.Height - 8
-                    theSolidBrush1 = New Drawing2D.LinearGradientBrush(theCenterRectangle, Color.FromArgb(&HD3, &HD5, &HDC), Color.FromArgb(&HFF, &HFF, &HFF), Drawing2D.LinearGradientMode.Vertical)
+                    theBandRectangle.X = theRectangle.X + 1
+                    theBandRectangle.Y = theRectangle.Y + 1
+                    theBandRectangle.Width = theRectangle.Width - 1
+                    theBandRectangle.Height = theRectangle.Height - 8
+                    theGradientBrush = New Drawing2D.LinearGradientBrush(theBandRectangle, Color.FromArgb(&HD3, &HD5, &HDC), Color.FromArgb(&HFF, &HFF, &HFF), Drawing2D.LinearGradientMode.Vertical)
 
                     theLinePen.Color = Color.FromArgb(&HB6, &HB6, &HC0)
                     theLinePen_2.Color = Color.FromArgb(&HDB, &HDB, &HE5)
@@ -484,7 +484,7 @@ Public Class MeldenixButton
                     '마우스 만 올라왔을때 
                     '
                     theOnMouse = True
-                    theSolidBrush1 = New Drawing2D.LinearGradientBrush(theCenterRectangle, Color.FromArgb(&HFC, &HFC, &HFC), Color.FromArgb(&HEB, &HEE, &HF3), Drawing2D.LinearGradientMode.Vertical)
+                    theGradientBrush = New Drawing2D.LinearGradientBrush(theBandRectangle, Color.FromArgb(&HFC, &HFC, &HFC), Color.FromArgb(&HEB, &HEE, &HF3), Drawing2D.LinearGradientMode.Vertical)
                     theLinePen.Color = Color.FromArgb(&HA9, &HA9, &HB3)
                     theLinePen_2.Color = Color.FromArgb(&H8E, &H8E, &H98)
                 End If
@@ -492,13 +492,13 @@ Public Class MeldenixButton
             Else
                 '버튼에서 마우스가 치웠을때 
                 '
-                theSolidBrush1 = New Drawing2D.LinearGradientBrush(theCenterRectangle, Color.FromArgb(&HFC, &HFC, &HFC), Color.FromArgb(&HE8, &HEB, &HF3), Drawing2D.LinearGradientMode.Vertical)
+                theGradientBrush = New Drawing2D.LinearGradientBrush(theBandRectangle, Color.FromArgb(&HFC, &HFC, &HFC), Color.FromArgb(&HE8, &HEB, &HF3), Drawing2D.LinearGradientMode.Vertical)
 
             End If
         Else
             ' 비활성화 
             '
-            theSolidBrush1 = New Drawing2D.LinearGradientBrush(theCenterRectangle, Color.FromArgb(&HFF, &HFF, &HFF), Color.FromArgb(&HFA, &HFA, &HFA), Drawing2D.LinearGradientMode.Vertical)
+            theGradientBrush = New Drawing2D.LinearGradientBrush(theBandRectangle, Color.FromArgb(&HFF, &HFF, &HFF), Color.FromArgb(&HFA, &HFA, &HFA), Drawing2D.LinearGradientMode.Vertical)
             theLinePen.Color = Color.FromArgb(&HE6, &HE6, &HE6)
             theLinePen_2.Color = Color.FromArgb(&HE6, &HE6, &HE6)
             theSolidBrush2.Color = Color.FromArgb(&HB4, &HB4, &HB4)
@@ -513,8 +513,8 @@ Public Class MeldenixButton
 
         e.Graphics.FillRectangle(theSolidBrush, theButtonDrawRectangle.X + 1, theButtonDrawRectangle.Y + 1, theButtonDrawRectangle.Width - 2, theButtonDrawRectangle.Height - 2)
 
-        e.Graphics.FillRectangle(theSolidBrush1, theCenterRectangle)
-        Dim toDown As Integer = IIf(theDown = True, 1, 0)
+        e.Graphics.FillRectangle(theGradientBrush, theBandRectangle)
+        Dim theDownOffset As Integer = IIf(theDown = True, 1, 0)
         ' The top and left edges use the lighter pen and the right and bottom edges the darker
         ' one, each with two-pixel corner cuts.
         theFirstPoint(0) = New Point(theRectangle.X, theRectangle.Y + theRectangle.Height - 2)
@@ -559,30 +559,30 @@ Public Class MeldenixButton
             ' GapImageX is added to the image x and again to the text x, and GapX is not used.
             ' With GapImageX 2 and a 16-pixel image, the image sits at 10 and the text at 10 + 16
             ' + 4 + 2 = 32.
-            e.Graphics.DrawString(Me.Text, Me.Font, theSolidBrush2, theX + Me.Image.Size.Width + 4 + GapImageX, Math.Round(theButtonDrawRectangle.Height / 2) + GapY + 1 + toDown, theStringFormat2)
+            e.Graphics.DrawString(Me.Text, Me.Font, theSolidBrush2, theX + Me.Image.Size.Width + 4 + GapImageX, Math.Round(theButtonDrawRectangle.Height / 2) + GapY + 1 + theDownOffset, theStringFormat2)
         Else
 
-            e.Graphics.DrawString(Me.Text, Me.Font, theSolidBrush2, theButtonDrawRectangle.Width / 2 + GapX, Math.Round(theButtonDrawRectangle.Height / 2) + GapY + 1 + toDown, theStringFormat)
+            e.Graphics.DrawString(Me.Text, Me.Font, theSolidBrush2, theButtonDrawRectangle.Width / 2 + GapX, Math.Round(theButtonDrawRectangle.Height / 2) + GapY + 1 + theDownOffset, theStringFormat)
 
         End If
 
 
         If Me.Focused = True Then
             '포커스에 따른 점선을 해준다. 
-            theCenterRectangle2.X = theCenterRectangle2.X + 2
-            theCenterRectangle2.Y = theCenterRectangle2.Y + 2
-            theCenterRectangle2.Width = theCenterRectangle2.Width - 5
-            theCenterRectangle2.Height = theCenterRectangle2.Height - 5
-            theLinePen_3.DashStyle = System.Drawing.Drawing2D.DashStyle.Dot
-            e.Graphics.DrawRectangle(theLinePen_3, theCenterRectangle2)
+            theFocusRectangle.X = theFocusRectangle.X + 2
+            theFocusRectangle.Y = theFocusRectangle.Y + 2
+            theFocusRectangle.Width = theFocusRectangle.Width - 5
+            theFocusRectangle.Height = theFocusRectangle.Height - 5
+            theFocusPen.DashStyle = System.Drawing.Drawing2D.DashStyle.Dot
+            e.Graphics.DrawRectangle(theFocusPen, theFocusRectangle)
         End If
         theSolidBrush.Dispose()
         theLinePen.Dispose()
-        theSolidBrush1.Dispose()
+        theGradientBrush.Dispose()
         theStringFormat.Dispose()
         theSolidBrush2.Dispose()
         theLinePen_2.Dispose()
-        theLinePen_3.Dispose()
+        theFocusPen.Dispose()
         theStringFormat2.Dispose()
         theSolidBrush3.Dispose()
     End Sub
@@ -595,12 +595,12 @@ Public Class MeldenixButton
         Dim theRectangle As Rectangle = theButtonDrawRectangle
         Dim theFirstPoint(3) As Point
         Dim theSecondPoint(5) As Point
-        Dim theCenterRectangle As Rectangle = theButtonDrawRectangle
+        Dim theFocusRectangle As Rectangle = theButtonDrawRectangle
 
         Dim theSolidBrush As New SolidBrush(Color.White)
         Dim theLinePen As New Pen(Color.FromArgb(&HD6, &HDB, &HE5))
         Dim theLinePen_2 As New Pen(Color.FromArgb(&HC5, &HCA, &HD4))
-        Dim theLinePen_CenterLine As New Pen(Color.FromArgb(&H88, &H91, &HA9))
+        Dim theFocusPen As New Pen(Color.FromArgb(&H88, &H91, &HA9))
         Dim theOnMouse As Boolean = False
         Dim theDown As Boolean = False
         Dim theStringFormat As New StringFormat
@@ -673,7 +673,7 @@ Public Class MeldenixButton
 
         e.Graphics.FillRectangle(theSolidBrush, theButtonDrawRectangle.X + 1, theButtonDrawRectangle.Y + 1, theButtonDrawRectangle.Width - 2, theButtonDrawRectangle.Height - 2)
 
-        Dim toDown As Integer = IIf(theDown = True, 1, 0)
+        Dim theDownOffset As Integer = IIf(theDown = True, 1, 0)
         ' With rounding off on a side, every corner offset there is 0 and that side's corners are
         ' square.
         theFirstPoint(0) = New Point(theRectangle.X, theRectangle.Y + theRectangle.Height - IIf(LeftRounding, 2, 0))
@@ -713,22 +713,22 @@ Public Class MeldenixButton
                 End Using
             End If
 
-            e.Graphics.DrawString(Me.Text, Me.Font, theSolidBrush2, theX + Me.Image.Size.Width + 4 + GapImageX, Math.Round(theButtonDrawRectangle.Height / 2) + GapY + 1 + toDown, theStringFormat2)
+            e.Graphics.DrawString(Me.Text, Me.Font, theSolidBrush2, theX + Me.Image.Size.Width + 4 + GapImageX, Math.Round(theButtonDrawRectangle.Height / 2) + GapY + 1 + theDownOffset, theStringFormat2)
         Else
 
-            e.Graphics.DrawString(Me.Text, Me.Font, theSolidBrush2, theButtonDrawRectangle.Width / 2 + GapX, Math.Round(theButtonDrawRectangle.Height / 2) + GapY + 1 + toDown, theStringFormat)
+            e.Graphics.DrawString(Me.Text, Me.Font, theSolidBrush2, theButtonDrawRectangle.Width / 2 + GapX, Math.Round(theButtonDrawRectangle.Height / 2) + GapY + 1 + theDownOffset, theStringFormat)
 
         End If
 
 
         If Me.Focused = True Then
             '포커스에 따른 점선을 해준다. 
-            theCenterRectangle.X = theCenterRectangle.X + 2
-            theCenterRectangle.Y = theCenterRectangle.Y + 2
-            theCenterRectangle.Width = theCenterRectangle.Width - 5
-            theCenterRectangle.Height = theCenterRectangle.Height - 5
-            theLinePen_CenterLine.DashStyle = System.Drawing.Drawing2D.DashStyle.Dot
-            e.Graphics.DrawRectangle(theLinePen_CenterLine, theCenterRectangle)
+            theFocusRectangle.X = theFocusRectangle.X + 2
+            theFocusRectangle.Y = theFocusRectangle.Y + 2
+            theFocusRectangle.Width = theFocusRectangle.Width - 5
+            theFocusRectangle.Height = theFocusRectangle.Height - 5
+            theFocusPen.DashStyle = System.Drawing.Drawing2D.DashStyle.Dot
+            e.Graphics.DrawRectangle(theFocusPen, theFocusRectangle)
         End If
 
 #Region "Dispose"
@@ -738,7 +738,7 @@ Public Class MeldenixButton
         theStringFormat.Dispose()
         theSolidBrush2.Dispose()
         theLinePen_2.Dispose()
-        theLinePen_CenterLine.Dispose()
+        theFocusPen.Dispose()
         theStringFormat2.Dispose()
         theSolidBrush3.Dispose()
 
@@ -823,14 +823,14 @@ Public Class MeldenixButton
 
         If SubTextMode = True AndAlso theContents.Split(vbCrLf).Length > 1 Then
             '부제 사용모드 확인 
-            Dim Arr_Temp As String() = theContents.Split(vbCrLf)
-            Arr_Temp(0) = Arr_Temp(0) + vbCrLf + " "  '띄어 쓰기는 꼭 포함된 문자. 그렇지 않으면 오류발생
+            Dim theLines As String() = theContents.Split(vbCrLf)
+            theLines(0) = theLines(0) + vbCrLf + " "  '띄어 쓰기는 꼭 포함된 문자. 그렇지 않으면 오류발생
             theContents = vbCrLf
-            For i As Integer = 1 To Arr_Temp.Length - 1
+            For i As Integer = 1 To theLines.Length - 1
                 ' Later pieces are joined with nothing between them.
-                theContents += Arr_Temp(i)
+                theContents += theLines(i)
             Next
-            e.Graphics.DrawString(Arr_Temp(0), Me.Font, theSolidBrush2, theButtonDrawRectangle.Width / 2 + GapX, Math.Round(theButtonDrawRectangle.Height / 2) + GapY + 1 + IIf(theDown = True, 1, 0), theStringFormat)
+            e.Graphics.DrawString(theLines(0), Me.Font, theSolidBrush2, theButtonDrawRectangle.Width / 2 + GapX, Math.Round(theButtonDrawRectangle.Height / 2) + GapY + 1 + IIf(theDown = True, 1, 0), theStringFormat)
             ' Flat sub text is 80% of the font size, e.g. 10pt becomes 8pt regular.
             Using theSubFont As New Font(Me.Font.Name, Me.Font.Size * 0.8)
                 e.Graphics.DrawString(theContents, theSubFont, theSolidBrush2, theButtonDrawRectangle.Width / 2 + GapX, Math.Round(theButtonDrawRectangle.Height / 2) + GapY + 1 + IIf(theDown = True, 1, 0), theStringFormat)
@@ -1029,16 +1029,16 @@ Public Class MeldenixButton
         ' Each call returns a new bitmap the size of the source image.
         Dim bmp As New Bitmap(img.Width, img.Height)
         Try
-            Dim graphics As Graphics = graphics.FromImage(bmp)
+            Dim graph As Graphics = Graphics.FromImage(bmp)
             Dim colormatrix As New System.Drawing.Imaging.ColorMatrix
             ' Matrix33 scales alpha only, starting from the identity matrix; 0.3 turns a fully
             ' opaque pixel into about 77.
             colormatrix.Matrix33 = opacity
             Dim imgAttribute As New System.Drawing.Imaging.ImageAttributes
             imgAttribute.SetColorMatrix(colormatrix, System.Drawing.Imaging.ColorMatrixFlag.[Default], System.Drawing.Imaging.ColorAdjustType.Bitmap)
-            graphics.DrawImage(img, New Rectangle(0, 0, bmp.Width, bmp.Height), 0, 0, img.Width, img.Height, GraphicsUnit.Pixel, imgAttribute)
+            graph.DrawImage(img, New Rectangle(0, 0, bmp.Width, bmp.Height), 0, 0, img.Width, img.Height, GraphicsUnit.Pixel, imgAttribute)
             imgAttribute.Dispose()
-            graphics.Dispose()
+            graph.Dispose()
         Catch
         End Try
 
@@ -1047,7 +1047,7 @@ Public Class MeldenixButton
     Private Function fnSetImageHard(ByVal img As Image) As Image
         Dim bmp As New Bitmap(img.Width, img.Height)
         Try
-            Dim graphics As Graphics = graphics.FromImage(bmp)
+            Dim graph As Graphics = Graphics.FromImage(bmp)
 
             Dim colormatrix As New System.Drawing.Imaging.ColorMatrix
             ' RGB are scaled by 0.9 and alpha is left alone; a channel of 200 becomes 180.
@@ -1058,9 +1058,9 @@ Public Class MeldenixButton
             Dim imgAttribute As New System.Drawing.Imaging.ImageAttributes
             imgAttribute.SetColorMatrix(colormatrix, System.Drawing.Imaging.ColorMatrixFlag.[Default], System.Drawing.Imaging.ColorAdjustType.Bitmap)
 
-            graphics.DrawImage(img, New Rectangle(0, 0, bmp.Width, bmp.Height), 0, 0, img.Width, img.Height, GraphicsUnit.Pixel, imgAttribute)
+            graph.DrawImage(img, New Rectangle(0, 0, bmp.Width, bmp.Height), 0, 0, img.Width, img.Height, GraphicsUnit.Pixel, imgAttribute)
             imgAttribute.Dispose()
-            graphics.Dispose()
+            graph.Dispose()
         Catch
         End Try
         Return bmp
