@@ -81,18 +81,18 @@ Public Partial Class MeldenixButtonTop
     ''' unchanged. Any drawing error is swallowed and the blank same-size bitmap is returned.
     ''' </summary>
     Private Function fnSetImageHard(img As Image) As Image
-        Dim cmxSoft As ColorMatrix
+        Dim cmxColor As ColorMatrix
         Dim iaAttributes As ImageAttributes
         Dim bmNewImage As Bitmap
         bmNewImage = New Bitmap(img.Width, img.Height)
         Try
             Dim graph As Graphics = Graphics.FromImage(bmNewImage)
-            cmxSoft = New ColorMatrix
-            cmxSoft.Matrix00 = 0.9F
-            cmxSoft.Matrix11 = 0.9F
-            cmxSoft.Matrix22 = 0.9F
+            cmxColor = New ColorMatrix
+            cmxColor.Matrix00 = 0.9F
+            cmxColor.Matrix11 = 0.9F
+            cmxColor.Matrix22 = 0.9F
             iaAttributes = New ImageAttributes
-            iaAttributes.SetColorMatrix(cmxSoft, ColorMatrixFlag.Default, ColorAdjustType.Bitmap)
+            iaAttributes.SetColorMatrix(cmxColor, ColorMatrixFlag.Default, ColorAdjustType.Bitmap)
             graph.DrawImage(img, New Rectangle(0, 0, bmNewImage.Width, bmNewImage.Height), 0, 0, img.Width, img.Height, GraphicsUnit.Pixel, iaAttributes)
             iaAttributes.Dispose()
             graph.Dispose()
@@ -105,16 +105,16 @@ Public Partial Class MeldenixButtonTop
     ''' returned bitmap blank.
     ''' </summary>
     Private Function fnSetImageOpacity(img As Image, opacity As Single) As Image
-        Dim cmxSoft As ColorMatrix
+        Dim cmxColor As ColorMatrix
         Dim iaAttributes As ImageAttributes
         Dim bmNewImage As Bitmap
         bmNewImage = New Bitmap(img.Width, img.Height)
         Try
             Dim graph As Graphics = Graphics.FromImage(bmNewImage)
-            cmxSoft = New ColorMatrix
-            cmxSoft.Matrix33 = opacity
+            cmxColor = New ColorMatrix
+            cmxColor.Matrix33 = opacity
             iaAttributes = New ImageAttributes
-            iaAttributes.SetColorMatrix(cmxSoft, ColorMatrixFlag.Default, ColorAdjustType.Bitmap)
+            iaAttributes.SetColorMatrix(cmxColor, ColorMatrixFlag.Default, ColorAdjustType.Bitmap)
             graph.DrawImage(img, New Rectangle(0, 0, bmNewImage.Width, bmNewImage.Height), 0, 0, img.Width, img.Height, GraphicsUnit.Pixel, iaAttributes)
             iaAttributes.Dispose()
             graph.Dispose()
@@ -148,16 +148,16 @@ Public Partial Class MeldenixButtonTop
         Dim blnPress As Boolean = False
         Dim strSF As New StringFormat
         Dim strSFTextImage As New StringFormat
-        Dim sbfButtonsDot As SolidBrush
+        Dim sbfText As SolidBrush
         Dim sbrDot = New SolidBrush(Color.White)
-        Dim colGanText As Color = Color.White
+        Dim colPressTint As Color = Color.White
 
         Try
             strSF.Alignment = StringAlignment.Center
             strSF.LineAlignment = StringAlignment.Center
             strSFTextImage.Alignment = StringAlignment.Near
             strSFTextImage.LineAlignment = StringAlignment.Center
-            sbfButtonsDot = New SolidBrush(MyBase.ForeColor)
+            sbfText = New SolidBrush(MyBase.ForeColor)
 
             ' rctBackGround, rctOutLine and rctBlurGradient are copied here, before the
             ' minimum-size clamps below, so the gradient and focus rectangles are never clamped.
@@ -207,7 +207,7 @@ Public Partial Class MeldenixButtonTop
                 lrbNormalGradientBG = New LinearGradientBrush(rctBlurGradient, Color.FromArgb(255, 255, 255), Color.FromArgb(250, 250, 250), LinearGradientMode.Vertical)
                 penOut1.Color = Color.FromArgb(230, 230, 230)
                 penOut2.Color = Color.FromArgb(230, 230, 230)
-                sbfButtonsDot.Color = Color.FromArgb(180, 180, 180)
+                sbfText.Color = Color.FromArgb(180, 180, 180)
                 sbrDot.Color = Color.FromArgb(180, 180, 180)
 
             ElseIf PointToClient(MousePosition).X < rctBlurBackground.Width And PointToClient(MousePosition).Y < rctBlurBackground.Height And PointToClient(MousePosition).X > rctBlurBackground.X And PointToClient(MousePosition).Y > rctBlurBackground.Y Then
@@ -230,17 +230,17 @@ Public Partial Class MeldenixButtonTop
                     rctBlurGradient.Height = rctBackGround.Height - 8
                     Select Case bsButtonStyle
                         Case ButtonStyle.DefaultButtons
-                            colGanText = Color.FromArgb(235, 250, 255)
+                            colPressTint = Color.FromArgb(235, 250, 255)
                         Case ButtonStyle.WorkButtons
-                            colGanText = Color.FromArgb(255, 245, 227)
+                            colPressTint = Color.FromArgb(255, 245, 227)
                         Case ButtonStyle.CloseButtons
-                            colGanText = Color.FromArgb(250, 237, 255)
+                            colPressTint = Color.FromArgb(250, 237, 255)
                         Case ButtonStyle.NoStyle
-                            colGanText = Color.FromArgb(220, 220, 220)
+                            colPressTint = Color.FromArgb(220, 220, 220)
                     End Select
 
                     ' Runs from the style's tint at the top to white at the bottom.
-                    lrbNormalGradientBG = New LinearGradientBrush(rctBlurGradient, colGanText, Color.FromArgb(255, 255, 255), LinearGradientMode.Vertical)
+                    lrbNormalGradientBG = New LinearGradientBrush(rctBlurGradient, colPressTint, Color.FromArgb(255, 255, 255), LinearGradientMode.Vertical)
                     penOut1.Color = Color.FromArgb(182 + intShade, 182 + intShade, 182 + intShade)
                     penOut2.Color = Color.FromArgb(219 + intShade, 219 + intShade, 219 + intShade)
                 End If
@@ -255,14 +255,14 @@ Public Partial Class MeldenixButtonTop
             e.Graphics.FillRectangle(lrbNormalGradientBG, rctBlurGradient)
 
             'Paint Button Dot
-            Dim intDotCSoft As Integer
+            Dim intPressOffset As Integer
             ' Pressing moves the marker and text down one pixel.
-            intDotCSoft = IIf(blnPress, 1, 0)
+            intPressOffset = IIf(blnPress, 1, 0)
             If Not bsButtonStyle = ButtonStyle.NoStyle Then
                 ' Right triangle with 6-pixel legs, set 3 pixels into the top-left corner.
-                ptsButtonArrow = New PointF() {New PointF(rctBackGround.X + 3, rctBackGround.Y + 3 + intDotCSoft),
-                                                New PointF(rctBackGround.X + 9, rctBackGround.Y + 3 + intDotCSoft),
-                                                New PointF(rctBackGround.X + 3, rctBackGround.Y + 9 + intDotCSoft)}
+                ptsButtonArrow = New PointF() {New PointF(rctBackGround.X + 3, rctBackGround.Y + 3 + intPressOffset),
+                                                New PointF(rctBackGround.X + 9, rctBackGround.Y + 3 + intPressOffset),
+                                                New PointF(rctBackGround.X + 3, rctBackGround.Y + 9 + intPressOffset)}
                 e.Graphics.FillPolygon(sbrDot, ptsButtonArrow)
             End If
             'Paint Outlines
@@ -297,7 +297,7 @@ Public Partial Class MeldenixButtonTop
 
             If Me.Image Is Nothing Then
                 'Get And Draw Text
-                e.Graphics.DrawString(MyBase.Text, MyBase.Font, sbfButtonsDot, CSng(rctBlurBackground.Width / 2 + GapX), CSng(Math.Round(rctBlurBackground.Height / 2) + GapY + 1 + intDotCSoft), strSF)
+                e.Graphics.DrawString(MyBase.Text, MyBase.Font, sbfText, CSng(rctBlurBackground.Width / 2 + GapX), CSng(Math.Round(rctBlurBackground.Height / 2) + GapY + 1 + intPressOffset), strSF)
             Else  'Draw Image + Write Text
 
                 Dim x As Integer = 0
@@ -328,7 +328,7 @@ Public Partial Class MeldenixButtonTop
 
                 ' GapImageX is added here a second time, so it moves the text twice as far as the
                 ' icon.
-                e.Graphics.DrawString(MyBase.Text, MyBase.Font, sbfButtonsDot, CSng(x + Me.Image.Size.Width + 4 + GapImageX), CSng(Math.Round(rctBlurBackground.Height / 2) + GapY + 1 + intDotCSoft), strSFTextImage)
+                e.Graphics.DrawString(MyBase.Text, MyBase.Font, sbfText, CSng(x + Me.Image.Size.Width + 4 + GapImageX), CSng(Math.Round(rctBlurBackground.Height / 2) + GapY + 1 + intPressOffset), strSFTextImage)
 
             End If
 
@@ -353,7 +353,7 @@ Public Partial Class MeldenixButtonTop
             If lrbNormalGradientBG IsNot Nothing Then lrbNormalGradientBG.Dispose()
             strSF.Dispose()
             strSFTextImage.Dispose()
-            sbfButtonsDot.Dispose()
+            sbfText.Dispose()
             sbrDot.Dispose()
         End Try
     End Sub
