@@ -413,7 +413,7 @@ Public Class MeldenixButton
     ''' and a dotted focus box.
     ''' </summary>
     Private Sub PaintWhite(ByVal e As PaintEventArgs)
-        Dim theButtonDrawRectangle As New Rectangle(New Point(0, 0), New Point(Me.Size.Width, Me.Size.Height))
+        Dim theButtonDrawRectangle As New Rectangle(New Point(0, 0), Me.Size)
         Dim theRectangle As Rectangle = theButtonDrawRectangle
         Dim theFirstPoint(3) As Point
         Dim theSecondPoint(5) As Point
@@ -591,7 +591,7 @@ Public Class MeldenixButton
     ''' off per side.
     ''' </summary>
     Private Sub PaintWhiteFlat(ByVal e As PaintEventArgs)
-        Dim theButtonDrawRectangle As New Rectangle(New Point(0, 0), New Point(Me.Size.Width, Me.Size.Height))
+        Dim theButtonDrawRectangle As New Rectangle(New Point(0, 0), Me.Size)
         Dim theRectangle As Rectangle = theButtonDrawRectangle
         Dim theFirstPoint(3) As Point
         Dim theSecondPoint(5) As Point

@@ -161,7 +161,7 @@ Public Partial Class MeldenixButtonTop
 
             ' rctBackGround, rctOutLine and rctBlurGradient are copied here, before the
             ' minimum-size clamps below, so the gradient and focus rectangles are never clamped.
-            Dim rctBlurBackground As Rectangle = New System.Drawing.Rectangle(New Point(0, 0), New Point(Size.Width - intRightPadding, Size.Height))
+            Dim rctBlurBackground As New Rectangle(New Point(0, 0), New Size(Size.Width - intRightPadding, Size.Height))
             rctBackGround = rctBlurBackground
             rctOutLine = rctBlurBackground
             rctBlurGradient = rctBlurBackground
@@ -284,7 +284,7 @@ Public Partial Class MeldenixButtonTop
             ' the second pen.
             e.Graphics.DrawLines(penOut2, ptsOutLine2)
 
-            'Paint Focus focusfix
+            'Paint Help Frame
             If blnHelpFocusTF = True Then
 
                 Dim pnFocus As Pen
@@ -300,14 +300,10 @@ Public Partial Class MeldenixButtonTop
                 e.Graphics.DrawString(MyBase.Text, MyBase.Font, sbfText, CSng(rctBlurBackground.Width / 2 + GapX), CSng(Math.Round(rctBlurBackground.Height / 2) + GapY + 1 + intPressOffset), strSF)
             Else  'Draw Image + Write Text
 
-                Dim x As Integer = 0
-                Dim y As Integer = 0
-
-                x = 8
-                x += GapImageX
+                Dim x As Integer = 8 + GapImageX
                 ' Centred vertically. A 16-high image on a 32-high control gives y = 16 - 8 = 8,
                 ' plus one when pressed.
-                y = (Me.Size.Height / 2) - (Me.Image.Size.Height / 2) + GapImageY + IIf(blnPress, 1, 0)
+                Dim y As Integer = (Me.Size.Height / 2) - (Me.Image.Size.Height / 2) + GapImageY + IIf(blnPress, 1, 0)
 
                 If Not Me.Enabled Then
                     ' Disabled icons are drawn at 30% opacity. Hover and press use the 90%
