@@ -1,5 +1,4 @@
 Imports System.Drawing.Drawing2D
-Imports System.Windows.Forms.VisualStyles.VisualStyleElement
 
 ''' <summary>
 ''' Shows the standard Panel icon in the toolbox.
@@ -60,9 +59,9 @@ Public Class MeldenixPanel
 
         Dim rctOutlinePanel As New Rectangle
         Dim rctBackgroundPanel As Rectangle
-        Dim sbfGradianEnd As New SolidBrush(colGradientEnd)
+        Dim sbfGradientEnd As New SolidBrush(colGradientEnd)
         Dim penOutlineColor As New Pen(colOutLine)
-        Dim lrbGadientColor As LinearGradientBrush = Nothing
+        Dim lrbGradientColor As LinearGradientBrush = Nothing
 
         ' The base call fills BackColor first. The end colour, band and outline are painted over
         ' it.
@@ -132,18 +131,18 @@ Public Class MeldenixPanel
             ' The band is always 30 high, whatever the panel height.
             rctBackgroundPanel.Height = 30
 
-            lrbGadientColor = New LinearGradientBrush(rctBackgroundPanel, colGradient, colGradientEnd, LinearGradientMode.Vertical)
+            lrbGradientColor = New LinearGradientBrush(rctBackgroundPanel, colGradient, colGradientEnd, LinearGradientMode.Vertical)
             ' Order matters: end colour over the whole area, then the band, then the outline on
             ' top.
-            e.Graphics.FillRectangle(sbfGradianEnd, rctOutlinePanel)
-            e.Graphics.FillRectangle(lrbGadientColor, rctBackgroundPanel)
+            e.Graphics.FillRectangle(sbfGradientEnd, rctOutlinePanel)
+            e.Graphics.FillRectangle(lrbGradientColor, rctBackgroundPanel)
 
             e.Graphics.DrawRectangle(penOutlineColor, rctOutlinePanel)
         Catch
         Finally
-            sbfGradianEnd.Dispose()
+            sbfGradientEnd.Dispose()
             penOutlineColor.Dispose()
-            lrbGadientColor.Dispose()
+            lrbGradientColor.Dispose()
         End Try
     End Sub
 End Class
