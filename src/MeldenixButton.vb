@@ -225,10 +225,8 @@ Public Class MeldenixButton
         Dim thePoints(7) As Point
         Dim theTopRectangle As Rectangle = theButtonDrawRectangle
         Dim theBottomRectangle As Rectangle = theButtonDrawRectangle
-        Dim theTempPath As New Drawing2D.GraphicsPath
         Dim theSolidBrush As New SolidBrush(Color.White)
         Dim theLinePen As New Pen(Color.Black)
-        Dim theNormalStartColor() As Color = {Color.FromArgb(&H0, 255, 255, 255)}
         Dim theOnMouse As Boolean = False
         Dim theDown As Boolean = False
         Dim theStringFormat As New StringFormat
@@ -400,7 +398,6 @@ Public Class MeldenixButton
 
         End If
 
-        theTempPath.Dispose()
         theSolidBrush.Dispose()
         theLinePen.Dispose()
         theTopBrush.Dispose()
@@ -428,7 +425,6 @@ Public Class MeldenixButton
         Dim theStringFormat As New StringFormat
         Dim theStringFormat2 As New StringFormat
         Dim theSolidBrush2 As New SolidBrush(Me.ForeColor)
-        Dim theSolidBrush3 As New SolidBrush(Color.White)
         theStringFormat.Alignment = StringAlignment.Center
         theStringFormat.LineAlignment = StringAlignment.Center
         theStringFormat2.Alignment = StringAlignment.Near
@@ -502,7 +498,6 @@ Public Class MeldenixButton
             theLinePen.Color = Color.FromArgb(&HE6, &HE6, &HE6)
             theLinePen_2.Color = Color.FromArgb(&HE6, &HE6, &HE6)
             theSolidBrush2.Color = Color.FromArgb(&HB4, &HB4, &HB4)
-            theSolidBrush3.Color = Color.FromArgb(&HB4, &HB4, &HB4)
 
 
         End If
@@ -584,7 +579,6 @@ Public Class MeldenixButton
         theLinePen_2.Dispose()
         theFocusPen.Dispose()
         theStringFormat2.Dispose()
-        theSolidBrush3.Dispose()
     End Sub
     ''' <summary>
     ''' Like the White look, but a single solid fill shows state, and corner rounding can be turned
@@ -606,7 +600,6 @@ Public Class MeldenixButton
         Dim theStringFormat As New StringFormat
         Dim theStringFormat2 As New StringFormat
         Dim theSolidBrush2 As New SolidBrush(Me.ForeColor)
-        Dim theSolidBrush3 As New SolidBrush(Color.White)
 
 
         theStringFormat.Alignment = StringAlignment.Center
@@ -663,7 +656,6 @@ Public Class MeldenixButton
             theLinePen.Color = Color.FromArgb(&HE6, &HE6, &HE6)
             theLinePen_2.Color = Color.FromArgb(&HE6, &HE6, &HE6)
             theSolidBrush2.Color = Color.FromArgb(&HB4, &HB4, &HB4)
-            theSolidBrush3.Color = Color.FromArgb(&HB4, &HB4, &HB4)
 
 
         End If
@@ -740,7 +732,6 @@ Public Class MeldenixButton
         theLinePen_2.Dispose()
         theFocusPen.Dispose()
         theStringFormat2.Dispose()
-        theSolidBrush3.Dispose()
 
 #End Region
 
@@ -754,7 +745,6 @@ Public Class MeldenixButton
 
         Dim theSolidBrush As New SolidBrush(FlatColorNormal)
         Dim theLinePen As New Pen(FlatColorOutLine)
-        Dim theLinePen_2 As New Pen(Color.White)
         Dim theOnMouse As Boolean = False
         Dim theDown As Boolean = False
         Dim theStringFormat As New StringFormat
@@ -846,7 +836,6 @@ Public Class MeldenixButton
         theLinePen.Dispose()
         theStringFormat.Dispose()
         theSolidBrush2.Dispose()
-        theLinePen_2.Dispose()
     End Sub
     ''' <summary>
     ''' Toggle look coloured by OnOff; hover is shown only while off.
@@ -931,7 +920,6 @@ Public Class MeldenixButton
 
         Dim theSolidBrush As New SolidBrush(FlatColorNormal)
         Dim theLinePen As New Pen(FlatColorOutLine)
-        Dim theLinePen_2 As New Pen(Color.White)
         Dim theOnMouse As Boolean = False
         Dim theDown As Boolean = False
         Dim theStringFormat As New StringFormat
@@ -1018,7 +1006,6 @@ Public Class MeldenixButton
         theLinePen.Dispose()
         theStringFormat.Dispose()
         theSolidBrush2.Dispose()
-        theLinePen_2.Dispose()
         theFont.Dispose()
     End Sub
 #End Region
